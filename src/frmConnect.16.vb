@@ -16,7 +16,7 @@ Partial Public Class frmConnect
     Public dWidth As Double
     Public dHeight As Double
 
-    Dim layoutArray(,) As Int16
+    Dim layoutArray(,) As Int16 = {{3, 16, 1, 1}, {3, 16, 1, 2}, {1, 3, 1, 1}, {1, 1, 1, 1}, {6, 2, 1, 1}, {6, 1, 1, 1}}
 
     Friend WithEvents CheckDMP As System.Windows.Forms.CheckBox
     Friend WithEvents CheckEPP As System.Windows.Forms.CheckBox

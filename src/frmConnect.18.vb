@@ -17,7 +17,7 @@ Partial Public Class frmConnect
     ''' and reopen it if asked. The form closes when it ends. It reads and writes form controls
     ''' directly.
     ''' </summary>
-    Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Try
 
             'To write trace output to the console, specify that the Console.Out stream be used.
@@ -421,6 +421,7 @@ Partial Public Class frmConnect
                 End If
                 ' The top site shape is kept in vFromShape at index SiteCount. vToShape is then
                 ' cleared before the next drop.
+                ReDim Preserve vFromShape(SiteCount + 5)
                 vFromShape(SiteCount) = vToShape
                 vToShape = Nothing
                 dblYLocation = (dblYLocation - 3)

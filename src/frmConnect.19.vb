@@ -8,9 +8,14 @@ Partial Public Class frmConnect
     ''' Set by the stop button. It is never cleared in this form.
     ''' </summary>
     Public StopDrawing As Boolean
-    Public SAVENEWFILE As String
+    Public SAVENEWFILE As String = My.Application.Info.DirectoryPath & IO.Path.DirectorySeparatorChar
     Public SAVEFILENAME As String
     Public SAVEFILELOCATION As String
+    Public TEMPLATEPATH As String = IO.Path.Combine(My.Application.Info.DirectoryPath, "CMMap.vss")
+    Public FILENAME As String = "CMMap.vsd"
+    Public strHelpPath As String = IO.Path.Combine(My.Application.Info.DirectoryPath, "CMMap.htm")
+    Public SiteCode3 As String
+    Public FirstSite As String
 
     Friend WithEvents BackgroundWorker1 As System.ComponentModel.BackgroundWorker
     Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
@@ -35,7 +40,7 @@ Partial Public Class frmConnect
     ''' to match: RadialCenter 0, RadialCurved 1, FlowChartOrg 2, FlowChartAngle 3, CircularSimple
     ''' 4, CircularAngle 5.
     ''' </summary>
-    Private Sub RadioButton1_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton1_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadialCenter.Enter
         RadialCenter.Checked = True
         RadialCurved.Checked = False
         FlowChartOrg.Checked = False
@@ -46,7 +51,7 @@ Partial Public Class frmConnect
         index1 = 0
 
     End Sub
-    Private Sub RadioButton2_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton2_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadialCurved.Enter
         RadialCenter.Checked = False
         RadialCurved.Checked = True
         FlowChartOrg.Checked = False
@@ -57,7 +62,7 @@ Partial Public Class frmConnect
 
     End Sub
 
-    Private Sub RadioButton3_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton3_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlowChartOrg.Enter
         RadialCenter.Checked = False
         RadialCurved.Checked = False
         FlowChartOrg.Checked = True
@@ -68,7 +73,7 @@ Partial Public Class frmConnect
 
     End Sub
 
-    Private Sub RadioButton4_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton4_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlowChartAngle.Enter
         RadialCenter.Checked = False
         RadialCurved.Checked = False
         FlowChartOrg.Checked = False
@@ -78,7 +83,7 @@ Partial Public Class frmConnect
         index1 = 3
     End Sub
 
-    Private Sub RadioButton5_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton5_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CircularSimple.Enter
         RadialCenter.Checked = False
         RadialCurved.Checked = False
         FlowChartOrg.Checked = False
@@ -88,7 +93,7 @@ Partial Public Class frmConnect
         index1 = 4
     End Sub
 
-    Private Sub RadioButton6_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton6_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CircularAngle.Enter
         RadialCenter.Checked = False
         RadialCurved.Checked = False
         FlowChartOrg.Checked = False
@@ -97,7 +102,7 @@ Partial Public Class frmConnect
         CircularAngle.Checked = True
         index1 = 5
     End Sub
-    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
         Try
             SAVEFILELOCATION = TxtLocation.Text
             SAVEFILENAME = TxtName.Text
@@ -202,7 +207,7 @@ Partial Public Class frmConnect
 
         End Try
     End Sub
-    Private Sub ToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton2.Click
         ' The box is modal, so StopDrawing is set only after the user presses OK, and drawing
         ' keeps going until then.
         MsgBox("Press OK to stop the process", MsgBoxStyle.Critical, Version)
@@ -216,7 +221,7 @@ Partial Public Class frmConnect
     ''' Saves the same settings as the run button, but needs no password and leaves the location box
     ''' as typed. It then cancels and closes the form.
     ''' </summary>
-    Private Sub ToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton4.Click
         'save Setting
 
         My.Settings.SiteServer = txtServer.Text
@@ -288,7 +293,7 @@ Partial Public Class frmConnect
     ''' template replaces the earlier selection instead of adding to it. The client count, Visio,
     ''' Visio open and debug boxes are options, not roles, and the templates leave them alone.
     ''' </summary>
-    Private Sub CM2012Template_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CM2012Template_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CM2012Template.Click
         Me.CheckACWSP.Checked = False
         Me.CheckACWP.Checked = False
         Me.CheckAIS.Checked = False
@@ -344,7 +349,7 @@ Partial Public Class frmConnect
     End Sub
 
 
-    Private Sub CM2007Template_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CM2007Template_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CM2007Template.Click
         Me.CheckACWSP.Checked = False
         Me.CheckACWP.Checked = False
         Me.CheckAIS.Checked = False
@@ -396,7 +401,7 @@ Partial Public Class frmConnect
         Me.CheckSQL.Checked = True
     End Sub
 
-    Private Sub SMS2003Template_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SMS2003Template_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SMS2003Template.Click
         Me.CheckACWSP.Checked = False
         Me.CheckACWP.Checked = False
         Me.CheckAIS.Checked = False
@@ -434,7 +439,7 @@ Partial Public Class frmConnect
         Me.CheckSLP.Checked = True
         Me.CheckSQL.Checked = True
     End Sub
-    Private Sub ToolStripButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton3.Click
         ' The help file comes from HelpProvider1's HelpNamespace and opens at its table of
         ' contents.
         Help.ShowHelp(Me, HelpProvider1.HelpNamespace, HelpNavigator.TableOfContents)

@@ -36,7 +36,7 @@ Partial Public Class frmConnect
     Public UserCount As Integer
     Public connection As WqlConnectionManager
     Public strSiteVersion As String
-    Public Version As String
+    Public Version As String = "CMMap 2.2"
 
     Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
     Friend WithEvents CheckSQL As System.Windows.Forms.CheckBox
@@ -78,7 +78,7 @@ Partial Public Class frmConnect
                 ElseIf SiteVersion = "SCCM 2007" Then
                     vFlowChartMaster = vStencil.Masters.Item("CM 2007 Primary Main")
                 Else
-                    vFlowChartMaster = vStencil.Masters.Item("2003 Primary Site Main")
+                    vFlowChartMaster = vStencil.Masters.Item("SMS 2003 Primary Site Main")
                 End If
             ElseIf SiteType = 2 Then
                 If SiteVersion = "SCCM 2012" Then
@@ -86,7 +86,7 @@ Partial Public Class frmConnect
                 ElseIf SiteVersion = "SCCM 2007" Then
                     vFlowChartMaster = vStencil.Masters.Item("CM 2007 Primary Main")
                 Else
-                    vFlowChartMaster = vStencil.Masters.Item("2003 Primary Site Main")
+                    vFlowChartMaster = vStencil.Masters.Item("SMS 2003 Primary Site Main")
                 End If
             ElseIf SiteType = 1 Then
                 If SiteVersion = "SCCM 2012" Then
@@ -111,9 +111,9 @@ Partial Public Class frmConnect
 
             If CheckClient.Checked Then
                 ' The five leading line breaks push the site details down inside the shape.
-                vToShape.Text = Environment.NewLine + Environment.NewLine + Environment.NewLine + Environment.NewLine + Environment.NewLine + SiteCode.ToUpper + Environment.NewLine + SiteServer.ToUpper + Environment.NewLine + strSiteVersion + Environment.NewLine + "Total Resources = " + UserCount.ToString
+                vToShape.Text = Environment.NewLine + Environment.NewLine + Environment.NewLine + Environment.NewLine + Environment.NewLine + SiteCode.ToUpper + Environment.NewLine + SiteServer.ToUpper + Environment.NewLine + SiteVersion + Environment.NewLine + "Total Resources = " + UserCount.ToString
             Else
-                vToShape.Text = Environment.NewLine + Environment.NewLine + Environment.NewLine + Environment.NewLine + Environment.NewLine + SiteCode.ToUpper + Environment.NewLine + SiteServer.ToUpper + Environment.NewLine + strSiteVersion
+                vToShape.Text = Environment.NewLine + Environment.NewLine + Environment.NewLine + Environment.NewLine + Environment.NewLine + SiteCode.ToUpper + Environment.NewLine + SiteServer.ToUpper + Environment.NewLine + SiteVersion
             End If
 
             If CheckDebug.Checked Then
@@ -141,7 +141,7 @@ Partial Public Class frmConnect
                 vBeginCell = vConnector.Cells("BeginX")
                 ' vFromShape(SiteCount) still holds the site drawn by the previous call, because
                 ' SiteCount is only incremented further down. Sites are therefore chained in
-                ' drawing order. On the first call the array is Nothing, so no connector is drawn.
+                ' drawing order.
                 vBeginCell.GlueTo(vFromShape(SiteCount).Cells("AlignCenter"))
                 vEndCell = vConnector.Cells("EndX")
                 vEndCell.GlueTo(vToShape.Cells("AlignCenter"))

@@ -87,7 +87,7 @@ Partial Public Class frmConnect
         End Try
     End Sub
 
-    Private Sub frmConnect_Load(sender As Object, e As EventArgs)
+    Private Sub frmConnect_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Try
             HelpProvider1.HelpNamespace = strHelpPath
