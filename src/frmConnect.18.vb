@@ -31,7 +31,7 @@ Partial Public Class frmConnect
             Dim tracer As System.IO.Stream = Nothing
             ' The log file is named after the application title, in the current directory.
             If System.IO.File.Exists(My.Application.Info.Title + ".log") Then
-                tracer = System.IO.File.OpenWrite(My.Application.Info.Title + ".log")
+                tracer = System.IO.File.Open(My.Application.Info.Title + ".log", System.IO.FileMode.Append)
             Else
                 tracer = System.IO.File.Create(My.Application.Info.Title + ".log")
             End If
