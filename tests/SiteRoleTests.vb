@@ -89,7 +89,7 @@ Public Class SiteRoleTests
     Public Sub ASiteShowsTheClientsAssignedToIt()
         Dim name As String = Server("CLIENTSRV",
             Site("CAS", 4, "CM1", "", "5.00"),
-            Site("P01", 2, "CM2", "CAS", "5.00"),
+            Site("P01", 2, "CM2", "CAS", "4.00"),
             <SMS_R_System Name="PC1" Client="1"><SMSAssignedSites>CAS</SMSAssignedSites></SMS_R_System>,
             <SMS_R_System Name="PC2" Client="1"><SMSAssignedSites>P01</SMSAssignedSites><SMSAssignedSites>CAS</SMSAssignedSites></SMS_R_System>,
             <SMS_R_System Name="PC3" Client="0"><SMSAssignedSites>CAS</SMSAssignedSites></SMS_R_System>,
@@ -100,9 +100,8 @@ Public Class SiteRoleTests
 
         Dim page = Draw(form, name)
 
-        Dim sites = Shapes(page, "CM 2012 Primary Main")
-        Assert.EndsWith("CAS" & vbLf & "CM1" & vbLf & "SCCM 2012" & vbLf & "Total Resources = 2", sites(0).@Text)
-        Assert.EndsWith("P01" & vbLf & "CM2" & vbLf & "SCCM 2012" & vbLf & "Total Resources = 3", sites(1).@Text)
+        Assert.EndsWith("CAS" & vbLf & "CM1" & vbLf & "SCCM 2012" & vbLf & "Total Resources = 2", Shapes(page, "CM 2012 Primary Main").Single().@Text)
+        Assert.EndsWith("P01" & vbLf & "CM2" & vbLf & "SCCM 2007" & vbLf & "Total Resources = 3", Shapes(page, "CM 2007 Primary Main").Single().@Text)
     End Sub
 
 End Class

@@ -39,14 +39,14 @@ Public Class StartTests
     ''' <summary>Starts CMMap.exe as mono does, in a fresh AppDomain, and returns what the watcher saw.</summary>
     Private Shared Function Start(ByVal newServer As String) As Tuple(Of Boolean, String())
         Dim program As AppDomain = AppDomain.CreateDomain("CMMap", Nothing, AppDomain.CurrentDomain.SetupInformation)
-        Try
-            Dim seen = CType(program.CreateInstanceAndUnwrap(GetType(Watcher).Assembly.FullName, GetType(Watcher).FullName), Watcher)
-            seen.Watch(newServer)
-            program.ExecuteAssembly(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CMMap.exe"))
-            Return Tuple.Create(seen.SawSplash, seen.Shown)
-        Finally
-            AppDomain.Unload(program)
-        End Try
+        Dim seen = CType(program.CreateInstanceAndUnwrap(GetType(Watcher).Assembly.FullName, GetType(Watcher).FullName), Watcher)
+        seen.Watch(newServer)
+        Dim running As New Thread(Sub() program.ExecuteAssembly(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CMMap.exe"))) With {.IsBackground = True}
+        running.Start()
+        Assert.True(running.Join(60000), "CMMap did not end after Exit")
+        Dim result = Tuple.Create(seen.SawSplash, seen.Shown)
+        AppDomain.Unload(program)
+        Return result
     End Function
 
     <Fact>
