@@ -47,12 +47,12 @@ Public Class SiteRoleTests
         Dim name As String = Server("VERSIONSRV",
             Site("CAS", 4, "CM1", "", "5.00"),
             Site("P01", 2, "CM2", "CAS", "4.00"),
-            Site("S01", 1, "SEC1", "P01", "3.00"),
+            Site("P02", 2, "CM3", "P01", "3.00"),
             Role("CAS", "SMS Device Management Point", "dmp2012"),
             Role("P01", "SMS Device Management Point", "dmp2007"),
             Role("P01", "SMS Fallback Status Point", "fsp2007"),
-            Role("S01", "SMS Fallback Status Point", "fsp2003"),
-            Role("S01", "SMS Client Access Point", "cap2003"))
+            Role("P02", "SMS Fallback Status Point", "fsp2003"),
+            Role("P02", "SMS Client Access Point", "cap2003"))
         Dim form = ShowForm()
         form.CheckDMP.Checked = True
         form.CheckFSP.Checked = True
@@ -63,12 +63,18 @@ Public Class SiteRoleTests
         Assert.Equal({"DMP" & vbLf & "DMP2007"}, Texts(page, "Device Management Point"))
         Assert.Equal({"FSP" & vbLf & "FSP2007"}, Texts(page, "Fallback Status Point"))
         Assert.Equal({"CAP" & vbLf & "CAP2003"}, Texts(page, "Client Access Point"))
+        Dim cap = Shapes(page, "Client Access Point").Single()
+        Dim capSite = ShapeById(page, page.<Shape>.Single(Function(s) s.@End = cap.@ID).@Begin)
+        Assert.Equal("SMS 2003 Primary Site Main", capSite.@Master)
     End Sub
 
     <Fact>
     Public Sub DistributionPointsSkipARepeatPxeImagesAndEmptyNames()
         Dim name As String = Server("DPSRV",
             Site("CAS", 4, "CM1", "", "5.00"),
+            Site("S01", 1, "SEC1", "CAS", "3.00"),
+            Role("S01", "SMS Distribution Point", "dps"),
+            Role("S01", "SMS Distribution Point", "dps"),
             DistributionPoint("CAS", "dpa"),
             DistributionPoint("CAS", "dpa"),
             DistributionPoint("CAS", "dpb", "\\DPB\SMSPXEIMAGES$\"),
@@ -81,7 +87,7 @@ Public Class SiteRoleTests
 
         Dim page = Draw(form, name)
 
-        Assert.Equal({"DP" & vbLf & "DPA", "DP" & vbLf & "DPC", "DP" & vbLf & "DPA"}, Texts(page, "Distribution Point"))
+        Assert.Equal({"DP" & vbLf & "DPA", "DP" & vbLf & "DPC", "DP" & vbLf & "DPA", "DP" & vbLf & "DPS"}, Texts(page, "Distribution Point"))
         Assert.Contains("No DP found", ListText(form))
     End Sub
 
