@@ -131,6 +131,15 @@ Namespace Microsoft.Office.Interop.Visio
         End Function
     End Class
 
+    Friend Module Lookup
+        ''' <summary>The item of that name; a name not there throws, as in Visio.</summary>
+        Friend Function Named(Of T)(ByVal items As List(Of T), ByVal nameFor As Func(Of T, String), ByVal name As Object) As T
+            Dim found As T = items.Find(Function(item) nameFor(item) = CStr(name))
+            If found Is Nothing Then Throw New COMException("Object name not found: " & CStr(name))
+            Return found
+        End Function
+    End Module
+
     Public Class Pages
         Friend ReadOnly List As New List(Of Page)
 
@@ -147,9 +156,7 @@ Namespace Microsoft.Office.Interop.Visio
 
         Public ReadOnly Property Item(ByVal NameOrIndex As Object) As Master
             Get
-                Dim found As Master = List.Find(Function(m) m.Name = CStr(NameOrIndex))
-                If found Is Nothing Then Throw New COMException("Object name not found: " & CStr(NameOrIndex))
-                Return found
+                Return Named(List, Function(m) m.Name, NameOrIndex)
             End Get
         End Property
     End Class
@@ -254,9 +261,7 @@ Namespace Microsoft.Office.Interop.Visio
 
         Public ReadOnly Property Item(ByVal NameOrIndex As Object) As Layer
             Get
-                Dim found As Layer = List.Find(Function(l) l.Name = CStr(NameOrIndex))
-                If found Is Nothing Then Throw New COMException("Object name not found: " & CStr(NameOrIndex))
-                Return found
+                Return Named(List, Function(l) l.Name, NameOrIndex)
             End Get
         End Property
 
