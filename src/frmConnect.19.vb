@@ -106,7 +106,7 @@ Partial Public Class frmConnect
         Try
             SAVEFILELOCATION = TxtLocation.Text
             SAVEFILENAME = TxtName.Text
-            ' No setting is written and the worker is not started when the password is empty, so
+            ' No setting is written and the run is not started when the password is empty, so
             ' an empty password leaves every saved choice unchanged.
             If txtPassword.Text = "" Then
                 MsgBox("Password Needed", MsgBoxStyle.Exclamation, Version)
@@ -180,15 +180,11 @@ Partial Public Class frmConnect
             'Debug
             My.Settings.Debug = Me.CheckDebug.Checked
 
-            ' RunWorkerAsync throws if the worker is already busy, so the button is disabled right
-            ' after starting it and stays disabled until IsBusy goes false. The DoEvents loop
-            ' keeps the form responsive meanwhile, so the stop button and other handlers can still
-            ' run while this handler waits.
-            BackgroundWorker1.RunWorkerAsync()
+            ' The run is called on the form's own thread, so only that thread touches the
+            ' controls. The button stays disabled until the run returns, and the DoEvents calls
+            ' inside the run keep the form responsive, so the stop button can still be pressed.
             Me.ToolStripButton1.Enabled = False
-            While BackgroundWorker1.IsBusy
-                System.Windows.Forms.Application.DoEvents()
-            End While
+            BackgroundWorker1_DoWork(BackgroundWorker1, Nothing)
             Me.ToolStripButton1.Enabled = True
 
         Catch ex As Exception
@@ -208,8 +204,8 @@ Partial Public Class frmConnect
         End Try
     End Sub
     Private Sub ToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton2.Click
-        ' The box is modal, so StopDrawing is set only after the user presses OK, and drawing
-        ' keeps going until then.
+        ' The box is modal, so a run in progress waits under it. StopDrawing is set when the user
+        ' presses OK, and from then on the run skips the steps that test it.
         MsgBox("Press OK to stop the process", MsgBoxStyle.Critical, Version)
         StopDrawing = True
         ' When the form was opened with ShowDialog, setting DialogResult ends the dialog without
