@@ -111,6 +111,13 @@ Partial Public Class frmConnect
             FlowChartAngle.Checked = My.Settings.Radio4
             CircularSimple.Checked = My.Settings.Radio5
             CircularAngle.Checked = My.Settings.Radio6
+            ' index1 follows the restored button, as the Enter handlers set it: Radio1 to Radio6
+            ' are index1 0 to 5.
+            If RadialCurved.Checked = True Then index1 = 1
+            If FlowChartOrg.Checked = True Then index1 = 2
+            If FlowChartAngle.Checked = True Then index1 = 3
+            If CircularSimple.Checked = True Then index1 = 4
+            If CircularAngle.Checked = True Then index1 = 5
             CheckACWSP.Checked = My.Settings.ACWSP
             CheckACWP.Checked = My.Settings.ACWP
             CheckAIS.Checked = My.Settings.AIS

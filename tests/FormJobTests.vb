@@ -30,6 +30,22 @@ Public Class FormJobTests
     End Sub
 
     <Fact>
+    Public Sub TheStyleRestoredAtStartIsTheOneTheDrawingGets()
+        Dim name As String = Server("RESTOREDSRV", Site("CAS", 4, "CM1", "", "5.00"))
+        Dim settings = Global.CMMap.My.MySettings.Default
+        For Each radio In {"Radio1", "Radio2", "Radio3", "Radio5", "Radio6"}
+            settings(radio) = False
+        Next
+        settings.Radio4 = True
+        Dim form = ShowForm()
+
+        Dim page = Draw(form, name)
+
+        Assert.True(form.FlowChartAngle.Checked)
+        Assert.Equal({1, 1, 1}, {8, 10, 9}.Select(Function(cell) CInt(PageCell(page, "SRC(1,24," & cell & ")"))))
+    End Sub
+
+    <Fact>
     Public Sub TheVisioOptionsPickTheVisibleVisioAndReopenTheDrawing()
         Dim name As String = Server("OPTIONSRV", Site("CAS", 4, "CM1", "", "5.00"))
         Dim form = ShowForm()
