@@ -113,7 +113,8 @@ Partial Public Class frmConnect
 
                             vBeginCell = vConnector.Cells("BeginX")
                             ' SiteCount must index the current site's shape in vFromShape. An
-                            ' index out of range throws and ends this site's drawing in the Catch.
+                            ' index out of range throws and ends this site's SUP drawing in the
+                            ' Catch.
                             vBeginCell.GlueTo(vFromShape(SiteCount).Cells("AlignCenter"))
 
                             vEndCell = vConnector.Cells("EndX")
@@ -151,11 +152,11 @@ Partial Public Class frmConnect
 
         Catch ex As Exception
 
-            ' Any failure stops drawing for this site, and shapes already dropped stay on the
-            ' page. The message box is titled with Version.
-            Trace.WriteLine("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.Message & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
-            ListBox1.Items.Add("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.ToString & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
-            MsgBox("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.ToString & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime, MsgBoxStyle.Exclamation, Version)
+            ' Any failure stops the SUP drawing for this site, and shapes already dropped stay on
+            ' the page. The message box is titled with Version.
+            Trace.WriteLine("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.Message) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
+            ListBox1.Items.Add("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.ToString) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
+            MsgBox("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.ToString) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime, MsgBoxStyle.Exclamation, Version)
 
         End Try
 
@@ -285,9 +286,9 @@ Partial Public Class frmConnect
         Catch ex As Exception
 
 
-            Trace.WriteLine("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.Message & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
-            ListBox1.Items.Add("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.ToString & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
-            MsgBox("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.ToString & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime, MsgBoxStyle.Exclamation, Version)
+            Trace.WriteLine("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.Message) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
+            ListBox1.Items.Add("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.ToString) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
+            MsgBox("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.ToString) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime, MsgBoxStyle.Exclamation, Version)
 
         End Try
 

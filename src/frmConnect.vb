@@ -36,7 +36,7 @@ Partial Public Class frmConnect
             My.Settings.FSP = CheckFSP.Checked
             My.Settings.MP = CheckMP.Checked
             My.Settings.OOB = CheckOOB.Checked
-            My.Settings.PXE = CheckPSP.Checked
+            My.Settings.PSP = CheckPSP.Checked
             My.Settings.RP = CheckRP.Checked
             My.Settings.RS = CheckRS.Checked
             My.Settings.SLP = CheckSLP.Checked
@@ -60,9 +60,9 @@ Partial Public Class frmConnect
             Loop
             ToolStripButton1.Enabled = True
         Catch ex As Exception
-            Trace.WriteLine("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.Message & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
-            ListBox1.Items.Add("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.ToString & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
-            MsgBox("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.ToString & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime, vbExclamation + vbOKOnly, Version)
+            Trace.WriteLine("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.Message) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
+            ListBox1.Items.Add("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.ToString) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
+            MsgBox("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.ToString) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime, vbExclamation + vbOKOnly, Version)
         End Try
     End Sub
 
@@ -81,9 +81,9 @@ Partial Public Class frmConnect
         Try
             targetPage.PageSheet.CellsSRC(Visio.VisSectionIndices.visSectionObject, Visio.VisRowIndices.visRowPageLayout, cellIndex).ResultIU = cellValue
         Catch ex As System.Runtime.InteropServices.COMException
-            Trace.WriteLine("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.Message & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
-            ListBox1.Items.Add("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.ToString & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
-            MsgBox("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.ToString & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime, vbExclamation + vbOKOnly, Version)
+            Trace.WriteLine("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.Message) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
+            ListBox1.Items.Add("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.ToString) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
+            MsgBox("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.ToString) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime, vbExclamation + vbOKOnly, Version)
         End Try
     End Sub
 
@@ -275,9 +275,9 @@ Partial Public Class frmConnect
                 ReDim Preserve vFromShape(SiteCount + 5)
             Next
         Catch ex As Exception
-            Trace.WriteLine("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.Message & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
-            ListBox1.Items.Add("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.ToString & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
-            MsgBox("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.ToString & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime, vbExclamation + vbOKOnly, Version)
+            Trace.WriteLine("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.Message) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
+            ListBox1.Items.Add("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.ToString) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
+            MsgBox("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.ToString) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime, vbExclamation + vbOKOnly, Version)
         End Try
     End Sub
 
@@ -414,9 +414,9 @@ Partial Public Class frmConnect
                 ListBox1.Items.Add("End DrawSite : " & My.Computer.Clock.LocalTime)
             End If
         Catch ex As Exception
-            Trace.WriteLine("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.Message & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
-            ListBox1.Items.Add("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.ToString & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
-            MsgBox("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & ex.InnerException.ToString & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime, vbExclamation + vbOKOnly, Version)
+            Trace.WriteLine("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.Message) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
+            ListBox1.Items.Add("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.ToString) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime)
+            MsgBox("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException Is Nothing, "", ex.InnerException.ToString) & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime, vbExclamation + vbOKOnly, Version)
         End Try
     End Sub
 

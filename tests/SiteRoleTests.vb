@@ -1,3 +1,4 @@
+Imports System.IO
 Imports Xunit
 
 Public Class SiteRoleTests
@@ -89,6 +90,29 @@ Public Class SiteRoleTests
 
         Assert.Equal({"DP" & vbLf & "DPA", "DP" & vbLf & "DPC", "DP" & vbLf & "DPA", "DP" & vbLf & "DPS"}, Texts(page, "Distribution Point"))
         Assert.Contains("No DP found", ListText(form))
+    End Sub
+
+    <Fact>
+    Public Sub ARoleWhoseMasterTheStencilLacksIsReportedAndTheRestIsDrawnAndSaved()
+        Dim name As String = Server("NOMASTERSRV",
+            Site("CAS", 4, "CM1", "", "5.00"),
+            Site("P01", 2, "CM2", "CAS", "4.00"),
+            Role("CAS", "SMS Software Update Point", "sup1"),
+            Role("P01", "SMS Management Point", "mp1"),
+            Role("P01", "SMS Reporting Point", "rp1"))
+        Dim form = ShowForm()
+        Dim stencil = File.ReadLines(form.TEMPLATEPATH).Where(Function(l) Not l.Contains("""Software Update Point""") AndAlso Not l.Contains("""Reporting Point""")).ToList()
+        form.TEMPLATEPATH = Path.Combine(Environment.CurrentDirectory, "old.vss")
+        File.WriteAllLines(form.TEMPLATEPATH, stencil)
+        form.CheckSUP.Checked = True
+        form.CheckMP.Checked = True
+        form.CheckRP.Checked = True
+
+        Dim page = Draw(form, name)
+
+        Assert.Equal({"MP" & vbLf & "MP1"}, Texts(page, "Management Point"))
+        Assert.Contains("Object name not found: Software Update Point", ListText(form))
+        Assert.Contains("Object name not found: Reporting Point", ListText(form))
     End Sub
 
     <Fact>
