@@ -282,7 +282,7 @@ Partial Public Class frmConnect
             SetPageLayoutAndRouting(vPage, 8, layoutArray(index1, 0))
             SetPageLayoutAndRouting(vPage, 10, layoutArray(index1, 1))
             SetPageLayoutAndRouting(vPage, 9, layoutArray(index1, 2))
-            If index1 = layoutArray.GetLength(0) Then
+            If index1 = layoutArray.GetLength(0) - 1 Then
                 SetPageLayoutAndRouting(vPage, 1, layoutArray(index1, 3))
             Else
                 SetPageLayoutAndRouting(vPage, 29, layoutArray(index1, 3))

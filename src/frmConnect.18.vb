@@ -602,8 +602,7 @@ Leave:
             My.Settings.FSP = CheckFSP.Checked
             My.Settings.MP = CheckMP.Checked
             My.Settings.OOB = CheckOOB.Checked
-            ' The setting named PXE holds the CheckPSP box.
-            My.Settings.PXE = CheckPSP.Checked
+            My.Settings.PSP = CheckPSP.Checked
             My.Settings.RP = CheckRP.Checked
             My.Settings.RS = CheckRS.Checked
             My.Settings.SLP = CheckSLP.Checked

@@ -151,7 +151,7 @@ Partial Public Class frmConnect
             'OOB
             My.Settings.OOB = Me.CheckOOB.Checked
             'PSP
-            My.Settings.PXE = Me.CheckPSP.Checked
+            My.Settings.PSP = Me.CheckPSP.Checked
             'RP
             My.Settings.RP = Me.CheckRP.Checked
             'RS
@@ -249,7 +249,7 @@ Partial Public Class frmConnect
         'OOB
         My.Settings.OOB = Me.CheckOOB.Checked
         'PSP
-        My.Settings.PXE = Me.CheckPSP.Checked
+        My.Settings.PSP = Me.CheckPSP.Checked
         'RP
         My.Settings.RP = Me.CheckRP.Checked
         'RS

@@ -52,9 +52,9 @@ Partial Public Class frmConnect
                     For Each result2 As IResultObject In results2
                         NALPath = result2("NALPath").StringValue.ToString
                         servername2 = result2("ServerName").StringValue.ToString
-                        ' servername holds the previous row's server name. A row is drawn only
-                        ' when its name differs from the row just before it, so only back-to-back
-                        ' repeats are skipped. The first row is compared with Nothing.
+                        ' servername holds the last server name seen. A row is drawn only when
+                        ' its name differs from it, so a repeat is skipped even when a row without
+                        ' a name stands between. The first row is compared with Nothing.
                         returnvalue = String.Compare(servername2, servername)
                         If returnvalue <> 0 Then
                             ' In VB, "= Nothing" on a String is true for both Nothing and "", so
@@ -109,7 +109,7 @@ Partial Public Class frmConnect
                                 Windows.Forms.Application.DoEvents()
                             End If
                         End If
-                        servername = servername2
+                        If servername2 <> Nothing Then servername = servername2
                     Next
                 Else
                     querysysres2 = "SELECT * FROM sms_distributionpointinfo WHERE SiteCode='" & safeSiteCode & "' AND IsPeerDP='0'"
@@ -123,8 +123,8 @@ Partial Public Class frmConnect
                         If NALPath.Contains("SMSPXEIMAGES") Then
                             servername2 = Nothing
                         End If
-                        ' servername2 is Nothing only after a PXE row. If the previous row was
-                        ' blanked too, Compare returns 0 and nothing is logged for this row.
+                        ' servername2 is Nothing after a PXE row. If no server came before it,
+                        ' Compare returns 0 and nothing is logged for this row.
                         returnvalue = String.Compare(servername2, servername)
                         If returnvalue <> 0 Then
                             If servername2 = Nothing Then
@@ -161,9 +161,9 @@ Partial Public Class frmConnect
                                 Windows.Forms.Application.DoEvents()
                             End If
                         End If
-                        ' After a blanked row this is Nothing, so the next real server is drawn
-                        ' even if it repeats the server before that row.
-                        servername = servername2
+                        ' A blanked row keeps the server before it, so that server is not drawn
+                        ' again when it repeats after the row.
+                        If servername2 <> Nothing Then servername = servername2
                     Next
                 End If
                 If CheckDebug.Checked = True Then

@@ -21,7 +21,9 @@ Public Class FormJobTests
 
             Dim page = Draw(form, name)
 
-            Assert.Equal(row.Value, {8, 10, 9, 29}.Select(Function(cell) CInt(PageCell(page, "SRC(1,24," & cell & ")"))))
+            ' The last row's fourth value goes to cell 1, the others' to cell 29.
+            Dim cells = {8, 10, 9, If(row.Key = "CircularAngle", 1, 29)}
+            Assert.Equal(row.Value, cells.Select(Function(cell) CInt(PageCell(page, "SRC(1,24," & cell & ")"))))
             Assert.Equal(1.0, PageCell(page, "PageWidth"))
             Assert.Equal(4.0, PageCell(page, "PageHeight"))
             Assert.Equal("Background world", page.<Shape>.Last().@Master)
@@ -108,7 +110,7 @@ Public Class FormJobTests
         Assert.Equal({"EXITSRV", "CONTOSO\exit", "/exit/", "exit.vsd"}, {settings.SiteServer, settings.User, settings.Location, settings.Name})
         Assert.Equal({False, False, False, False, False, True}, {settings.Radio1, settings.Radio2, settings.Radio3, settings.Radio4, settings.Radio5, settings.Radio6})
         Assert.All({settings.AIS, settings.BDP, settings.CAP, settings.ClientCount, settings.DMP, settings.DP, settings.FSP, settings.MP,
-                    settings.OOB, settings.PXE, settings.RP, settings.RS, settings.SLP, settings.SUP, settings.SQLServer, settings.SMP,
+                    settings.OOB, settings.PSP, settings.RP, settings.RS, settings.SLP, settings.SUP, settings.SQLServer, settings.SMP,
                     settings.SHV, settings.FEPRC, settings.FEPRS, settings.FEPDW, settings.VisioVisible, settings.VisioOpen, settings.Debug},
                    Sub(saved) Assert.True(saved))
     End Sub
