@@ -57,13 +57,9 @@ Partial Public Class frmConnect
                         End If
 
                         Dim strQuery As String = Nothing
-                        Dim oSearcherCollection As ManagementObjectSearcher = Nothing
-                        Dim oSearcher As ManagementObject = Nothing
                         Dim strresourcetype As String = Nothing
                         Dim strsitecode As String = Nothing
                         Dim strservername As String = Nothing
-                        Dim strerror As String = Nothing
-                        Dim strrolename As String = Nothing
 
                         Trace.WriteLine("Searching for Application Catalog Website Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                         ListBox1.Items.Add("Searching for Application Catalog Website Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
@@ -213,13 +209,9 @@ Partial Public Class frmConnect
                         End If
 
                         Dim strQuery As String = Nothing
-                        Dim oSearcherCollection As ManagementObjectSearcher = Nothing
-                        Dim oSearcher As ManagementObject = Nothing
                         Dim strresourcetype As String = Nothing
                         Dim strsitecode As String = Nothing
                         Dim strservername As String = Nothing
-                        Dim strerror As String = Nothing
-                        Dim strrolename As String = Nothing
 
                         Trace.WriteLine("Searching for Certificate Registration Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                         ListBox1.Items.Add("Searching for Certificate Registration Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)

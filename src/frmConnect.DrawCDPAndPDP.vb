@@ -51,14 +51,9 @@ Partial Public Class frmConnect
                 End If
 
                 Dim strQuery As String = Nothing
-                Dim objSearcher As ManagementObjectSearcher = Nothing
-                Dim objManagementObject As ManagementObject = Nothing
                 Dim strResourceType As String = Nothing
                 Dim strSiteNumber As String = Nothing
                 Dim strServer As String = Nothing
-                Dim strLocation As String = Nothing
-                Dim strDescription As String = Nothing
-                Dim strRegion As String = Nothing
 
                 Trace.WriteLine("Searching for Cloud-based Distribution Point : " & UCase(SiteServer) & ": " & My.Computer.Clock.LocalTime)
                 ListBox1.Items.Add("Searching for Cloud-based Distribution Point : " & UCase(SiteServer) & ": " & My.Computer.Clock.LocalTime)
@@ -193,14 +188,9 @@ Partial Public Class frmConnect
                 End If
 
                 Dim strQuery As String = Nothing
-                Dim objSearcher As ManagementObjectSearcher = Nothing
-                Dim objManagementObject As ManagementObject = Nothing
                 Dim strResourceType As String = Nothing
                 Dim strSiteNumber As String = Nothing
                 Dim strServer As String = Nothing
-                Dim strLocation As String = Nothing
-                Dim strDescription As String = Nothing
-                Dim strRegion As String = Nothing
 
                 Trace.WriteLine("Searching for Pull Distribution Point : " & UCase(SiteServer) & ": " & My.Computer.Clock.LocalTime)
                 ListBox1.Items.Add("Searching for Pull Distribution Point : " & UCase(SiteServer) & ": " & My.Computer.Clock.LocalTime)

@@ -31,8 +31,6 @@ Partial Public Class frmConnect
                 End If
                 '-------------------------Start Code to Process Site DPShips------------------------------------------------------
                 Dim querysysres2 As String = Nothing
-                Dim querysysres As ManagementObjectSearcher = Nothing
-                Dim objserv As ManagementObject = Nothing
                 Dim systype As String = Nothing
                 Dim servername2 As String = Nothing
                 Dim NALPath As String = Nothing
@@ -209,13 +207,9 @@ Partial Public Class frmConnect
                     End If
                     '-------------------------Start Code to Process Site SMPS--------------------------------------------------
                     Dim querysys As String = Nothing
-                    Dim querysysres As ManagementObjectSearcher = Nothing
-                    Dim objserv As ManagementObject = Nothing
                     Dim resulttype As String = Nothing
                     Dim sitecode2 As String = Nothing
                     Dim servername As String = Nothing
-                    Dim resulttype2 As String = Nothing
-                    Dim servername2 As String = Nothing
                     Dim safeSiteCode As String = SiteCode.Replace("\", "\\").Replace("'", "\'")
                     Trace.WriteLine("Searching for State Migration Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                     ListBox1.Items.Add("Searching for State Migration Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)

@@ -45,13 +45,9 @@ Partial Public Class frmConnect
                             ListBox1.Items.Add("Adding EPP Visio Layer : " & My.Computer.Clock.LocalTime)
                         End If
                         Dim query As String = Nothing
-                        Dim searcher As ManagementObjectSearcher = Nothing
-                        Dim queryObj As ManagementObject = Nothing
                         Dim resourceType As String = Nothing
                         Dim siteCode1 As String = Nothing
                         Dim serverName As String = Nothing
-                        Dim requestedConfig As String = Nothing
-                        Dim roleName As String = Nothing
                         Trace.WriteLine("Searching for Enrollment Proxy Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                         ListBox1.Items.Add("Searching for Enrollment Proxy Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                         ' Backslashes are doubled before quotes are escaped, so the backslash
@@ -159,13 +155,9 @@ Partial Public Class frmConnect
                             ListBox1.Items.Add("Adding DMP Visio Layer : " & My.Computer.Clock.LocalTime)
                         End If
                         Dim query As String = Nothing
-                        Dim searcher As ManagementObjectSearcher = Nothing
-                        Dim queryObj As ManagementObject = Nothing
                         Dim resourceType As String = Nothing
                         Dim siteCode1 As String = Nothing
                         Dim serverName As String = Nothing
-                        Dim requestedConfig As String = Nothing
-                        Dim roleName As String = Nothing
                         Trace.WriteLine("Searching for Device Management Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                         ListBox1.Items.Add("Searching for Device Management Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                         ' Same escaping order as in DrawEPP: backslashes first, then quotes.
@@ -245,7 +237,6 @@ Partial Public Class frmConnect
     ''' </summary>
     Public Sub ShellAndWait(ByVal FileName As String, ByVal Arguments As String, ByVal WorkingDirectory As String)
         Try
-            Dim exitCode As String = ""
             Dim myProcess As New Process
             ' This code starts the app and waits for it to finish.
             With myProcess

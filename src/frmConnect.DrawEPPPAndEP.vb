@@ -47,13 +47,10 @@ Partial Public Class frmConnect
 
                     'Initialize the variables and set to "nothing".
                     Dim SCCMQuery As String = Nothing
-                    Dim searcher As ManagementObjectSearcher = Nothing
-                    Dim item As ManagementObject = Nothing
                     Dim ResourceType As String = Nothing
                     Dim Role As String = Nothing
                     Dim ServerName As String = Nothing
                     Dim SiteCodeReturned As String = Nothing
-                    Dim SmsProviderObjectPath As String = Nothing
 
                     ' This progress line is written whether or not debug is checked.
                     Trace.WriteLine("Searching for Endpoint Protection Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
@@ -193,13 +190,10 @@ Partial Public Class frmConnect
 
                     'Initialize the variables and set to "nothing".
                     Dim SCCMQuery As String = Nothing
-                    Dim searcher As ManagementObjectSearcher = Nothing
-                    Dim item As ManagementObject = Nothing
                     Dim ResourceType As String = Nothing
                     Dim Role As String = Nothing
                     Dim ServerName As String = Nothing
                     Dim SiteCodeReturned As String = Nothing
-                    Dim SmsProviderObjectPath As String = Nothing
 
                     Trace.WriteLine("Searching for Enrollment Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                     ListBox1.Items.Add("Searching for Enrollment Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)

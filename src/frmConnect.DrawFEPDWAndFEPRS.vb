@@ -38,15 +38,6 @@ Partial Public Class frmConnect
                         ListBox1.Items.Add("Adding FEPDW Visio Layer : " & My.Computer.Clock.LocalTime)
                     End If
 
-                    Dim MPRObjQuery As String = Nothing
-                    Dim MPRObj As ManagementObjectSearcher = Nothing
-                    Dim MPRObjMO As ManagementObject = Nothing
-                    Dim MPRObjPath As String = Nothing
-                    Dim MPRObjServer As String = Nothing
-                    Dim MPRObjSiteCode As String = Nothing
-                    Dim MPRObjDW As String = Nothing
-
-                    Dim namedValueDictionary As New SmsNamedValuesDictionary()
                     Dim result As IResultObject = Nothing
                     Dim FEPDW As String = Nothing
 
@@ -163,15 +154,6 @@ Partial Public Class frmConnect
                         ListBox1.Items.Add("Adding FEPRS Visio Layer : " & My.Computer.Clock.LocalTime)
                     End If
 
-                    Dim MPRObjQuery As String = Nothing
-                    Dim MPRObj As ManagementObjectSearcher = Nothing
-                    Dim MPRObjMO As ManagementObject = Nothing
-                    Dim MPRObjPath As String = Nothing
-                    Dim MPRObjServer As String = Nothing
-                    Dim MPRObjSiteCode As String = Nothing
-                    Dim MPRObjDWSRV As String = Nothing
-
-                    Dim namedValueDictionary As New SmsNamedValuesDictionary()
                     Dim result As IResultObject = Nothing
                     Dim FEPRS As String = Nothing
 

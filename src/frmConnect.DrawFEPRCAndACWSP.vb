@@ -44,17 +44,7 @@ Partial Public Class frmConnect
                         ListBox1.Items.Add("Adding FEPRC Visio Layer : " & My.Computer.Clock.LocalTime)
                     End If
 
-                    'Initialize local parameters
-                    Dim strWQLQuery As String = Nothing
-                    Dim wmiSite As ManagementObjectSearcher = Nothing
-                    Dim wmiObject As ManagementObject = Nothing
-                    Dim strSiteCode As String = Nothing
-                    Dim strSiteName As String = Nothing
-                    Dim strSiteServer As String = Nothing
-                    Dim strSiteSQLServer As String = Nothing
-
                     ' Query WMI provider (SMS_SCI_Configuration) for FEPRC information
-                    Dim namedValues As New SmsNamedValuesDictionary
                     Dim oItem As Microsoft.ConfigurationManagement.ManagementProvider.IResultObject = Nothing
                     Dim strFepRC As String = Nothing
 
@@ -198,13 +188,9 @@ Partial Public Class frmConnect
 
                     'Initialize local parameters
                     Dim strWQLQuery As String = Nothing
-                    Dim wmiSite As ManagementObjectSearcher = Nothing
-                    Dim wmiObject As ManagementObject = Nothing
                     Dim strResourceType As String = Nothing
                     Dim strSiteCode As String = Nothing
                     Dim strServerName As String = Nothing
-                    Dim strServerRoleName As String = Nothing
-                    Dim strServerRole As String = Nothing
                     Dim oItem As Microsoft.ConfigurationManagement.ManagementProvider.IResultObject
 
                     Trace.WriteLine("Searching for Application Catalog Web Service Point : " & SiteServer.ToUpper() & ": " & My.Computer.Clock.LocalTime)

@@ -263,14 +263,10 @@ Partial Public Class frmConnect
                 Dim SiteName As String
                 Dim SiteVersion As String
                 Dim siteType As Integer
-                Dim componentName As String
 
                 ' If the query returns no rows these stay Nothing, and SiteVersion.StartsWith
                 ' below throws, so the run ends in the Catch block with nothing drawn.
                 siteCode = Nothing
-                componentName = Nothing
-                Dim globalSearch As System.Management.ManagementObjectSearcher = Nothing
-                Dim globalObj As System.Management.ManagementObject = Nothing
                 componentServer = Nothing
                 reportingSite = Nothing
                 SiteName = Nothing

@@ -37,13 +37,9 @@ Partial Public Class frmConnect
                 End If
 
                 Dim DefaultManagementPoint As String = Nothing
-                Dim query As ManagementObjectSearcher = Nothing
-                Dim queryCollection As ManagementObject = Nothing
                 Dim SystemResourceResourceType As String = Nothing
                 Dim SystemResourceSiteCode As String = Nothing
                 Dim SystemResourceServerName As String = Nothing
-                Dim SystemResourceRoleName As String = Nothing
-                Dim updatedString As String = Nothing
 
                 Dim searcher As IResultObject
                 Dim managementPointresults As IResultObject
@@ -167,13 +163,9 @@ Partial Public Class frmConnect
                     End If
 
                     Dim DefaultManagementPoint As String = Nothing
-                    Dim query As ManagementObjectSearcher = Nothing
-                    Dim queryCollection As ManagementObject = Nothing
                     Dim SystemResourceResourceType As String = Nothing
                     Dim SystemResourceSiteCode As String = Nothing
                     Dim SystemResourceServerName As String = Nothing
-                    Dim SystemResourceRoleName As String = Nothing
-                    Dim updatedString As String = Nothing
 
                     Dim searcher As IResultObject
                     Dim managementPointresults As IResultObject

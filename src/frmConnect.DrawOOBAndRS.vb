@@ -35,13 +35,10 @@ Partial Public Class frmConnect
                     End If
 
                     Dim Query As String = Nothing
-                    Dim query1 As ManagementObjectSearcher = Nothing
-                    Dim queryCollection As ManagementObject = Nothing
                     Dim ResourceType As String = Nothing
                     Dim SiteCodeCHK As String = Nothing
                     Dim ServerName As String = Nothing
                     Dim RoleName As String = Nothing
-                    Dim ResourceID As String = Nothing
 
                     ' The site server's name is logged here, not the name of the service point
                     ' found.
@@ -167,13 +164,10 @@ Partial Public Class frmConnect
                     End If
 
                     Dim Query As String = Nothing
-                    Dim query1 As ManagementObjectSearcher = Nothing
-                    Dim queryCollection As ManagementObject = Nothing
                     Dim ResourceType As String = Nothing
                     Dim SiteCodeCHK As String = Nothing
                     Dim ServerName As String = Nothing
                     Dim RoleName As String = Nothing
-                    Dim ResourceID As String = Nothing
 
                     Trace.WriteLine("Searching for Reporting Services Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                     ListBox1.Items.Add("Searching for Reporting Services Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)

@@ -38,13 +38,9 @@ Partial Public Class frmConnect
                     End If
                     ' Find the PXE Service Point Server
                     Dim PSPquery As String = Nothing
-                    Dim PSPSearcher As ManagementObjectSearcher = Nothing
-                    Dim PSP As ManagementObject = Nothing
                     Dim PSPResourceType As String = Nothing
                     Dim PSPSiteCode As String = Nothing
                     Dim PSPServerName As String = Nothing
-                    Dim PSPNALType As String = Nothing
-                    Dim PSProleName As String = Nothing
 
                     ' Add PSP Visio Layer
                     vLayer = vExistingLayers.Item("PSP")
@@ -188,13 +184,9 @@ Partial Public Class frmConnect
                     End If
                     ' Find the AIS Server
                     Dim aisQuery As String = Nothing
-                    Dim aisSearcher As ManagementObjectSearcher = Nothing
-                    Dim ais As ManagementObject = Nothing
                     Dim AIiresourceType As String = Nothing
                     Dim AIsiteCode As String = Nothing
                     Dim AIservername As String = Nothing
-                    Dim AInaltype As String = Nothing
-                    Dim AIrolename As String = Nothing
 
                     ' Add AIS Visio Layer
                     vLayer = vExistingLayers.Item("AIS")

@@ -40,10 +40,8 @@ Partial Public Class frmConnect
 
                     ' Define WMI object for enumeration
                     Dim vWMIObject As String = Nothing 'Used to house SQL statements
-                    Dim objSearcher As ManagementObjectSearcher = Nothing        'Object used to search WMI
-                    Dim svWMI_Win32_OS As ManagementObject = Nothing 'object for storing return data
-                    Dim svResourceType, svSQLServer, svSystemRoles, svRoleName, svSiteCode As String
-                    svResourceType = Nothing : svSQLServer = Nothing : svSystemRoles = Nothing : svRoleName = Nothing : svSiteCode = Nothing
+                    Dim svResourceType, svSQLServer, svSiteCode As String
+                    svResourceType = Nothing : svSQLServer = Nothing : svSiteCode = Nothing
 
                     'SLP
                     Trace.WriteLine("Searching for Server Locator Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
@@ -172,10 +170,8 @@ Partial Public Class frmConnect
 
                     ' Define WMI object for enumeration
                     Dim vWMIObject As String = Nothing 'Used to house SQL statements
-                    Dim objSearcher As ManagementObjectSearcher = Nothing        'Object used to search WMI
-                    Dim svWMI_Win32_OS As ManagementObject = Nothing 'object for storing return data
-                    Dim svResourceType, svSQLServer, svSystemRoles, svRoleName, svSiteCode As String
-                    svResourceType = Nothing : svSQLServer = Nothing : svSystemRoles = Nothing : svRoleName = Nothing : svSiteCode = Nothing
+                    Dim svResourceType, svSQLServer, svSiteCode As String
+                    svResourceType = Nothing : svSQLServer = Nothing : svSiteCode = Nothing
 
                     'CAP
                     Trace.WriteLine("Searching for Client Access Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)

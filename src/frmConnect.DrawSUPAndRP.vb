@@ -41,13 +41,9 @@ Partial Public Class frmConnect
                     End If
 
                     Dim SQLQuery As String = Nothing
-                    Dim SMSSoftwareQuery As ManagementObjectSearcher = Nothing
-                    Dim SMSSoftwareResult As ManagementObject = Nothing
                     Dim SMSSoftwareObject As String = Nothing
                     Dim SMSSoftwareSiteCode As String = Nothing
                     Dim SMSSoftwareServerName As String = Nothing
-                    Dim SMSSoftwareInstalledPath As String = Nothing
-                    Dim SMSSoftwareCreationTime As String = Nothing
 
                     Trace.WriteLine("Searching for Software Update Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                     ListBox1.Items.Add("Searching for Software Update Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
@@ -193,13 +189,9 @@ Partial Public Class frmConnect
                     End If
 
                     Dim SQLQuery As String = Nothing
-                    Dim SMSSoftwareQuery As ManagementObjectSearcher = Nothing
-                    Dim SMSSoftwareResult As ManagementObject = Nothing
                     Dim SMSSoftwareObject As String = Nothing
                     Dim SMSSoftwareSiteCode As String = Nothing
                     Dim SMSSoftwareServerName As String = Nothing
-                    Dim SMSSoftwareInstalledPath As String = Nothing
-                    Dim SMSSoftwareCreationTime As String = Nothing
 
                     Trace.WriteLine("Searching for Reporting Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                     ListBox1.Items.Add("Searching for Reporting Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)

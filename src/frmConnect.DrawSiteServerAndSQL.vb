@@ -221,22 +221,14 @@ Partial Public Class frmConnect
                 End If
 
                 Dim strsql As String
-                Dim mgtObjSearcher As ManagementObjectSearcher
-                Dim mgtObjItem As ManagementObject
                 Dim strResourceType As String
                 Dim strSiteCode As String
                 Dim strSiteServer As String
-                Dim strOSVersion As String
-                Dim strRoleName As String
 
                 strsql = Nothing
-                mgtObjSearcher = Nothing
-                mgtObjItem = Nothing
                 strResourceType = Nothing
                 strSiteCode = Nothing
                 strSiteServer = Nothing
-                strOSVersion = Nothing
-                strRoleName = Nothing
 
                 Trace.WriteLine("Searching for SQL : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                 ListBox1.Items.Add("Searching for SQL : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)

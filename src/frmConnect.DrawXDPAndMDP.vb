@@ -50,13 +50,9 @@ Partial Public Class frmConnect
                         End If
 
                         Dim query As String = Nothing
-                        Dim Searching As ManagementObjectSearcher = Nothing
-                        Dim Management As ManagementObject = Nothing
                         Dim ResourceType As String = Nothing
                         Dim SiteCodeDB As String = Nothing
                         Dim ServerName As String = Nothing
-                        Dim NALPath As String = Nothing
-                        Dim ServerIP As String = Nothing
 
                         Trace.WriteLine("Searching for PXE Distribution Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                         ListBox1.Items.Add("Searching for PXE Distribution Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
@@ -182,13 +178,9 @@ Partial Public Class frmConnect
                         End If
 
                         Dim query As String = Nothing
-                        Dim Searching As ManagementObjectSearcher = Nothing
-                        Dim Management As ManagementObject = Nothing
                         Dim ResourceType As String = Nothing
                         Dim SiteCodeDB As String = Nothing
                         Dim ServerName As String = Nothing
-                        Dim NALPath As String = Nothing
-                        Dim ServerIP As String = Nothing
 
                         Trace.WriteLine("Searching for Multicast Distribution Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                         ListBox1.Items.Add("Searching for Multicast Distribution Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)

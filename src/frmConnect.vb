@@ -91,7 +91,6 @@ Partial Public Class frmConnect
 
         Try
             HelpProvider1.HelpNamespace = strHelpPath
-            Dim originalValue As Boolean = Control.CheckForIllegalCrossThreadCalls
             ' This is process-wide. With it off, controls touched from another thread, such as the
             ' background worker's, raise no InvalidOperationException.
             Control.CheckForIllegalCrossThreadCalls = False
@@ -212,9 +211,6 @@ Partial Public Class frmConnect
         Try
             Dim CFG As String
             Dim SiteCode As String = vbNullString
-            Dim ParentSiteCode As String = vbNullString
-            Dim objSCCMResults As System.Management.ManagementObjectSearcher = Nothing
-            Dim objSCCMResult As System.Management.ManagementObject = Nothing
             Dim ServerName As String = vbNullString
             Dim ReportingSiteCode As String = vbNullString
             Dim SiteName As String = vbNullString
