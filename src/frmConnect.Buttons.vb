@@ -14,7 +14,7 @@ Partial Public Class frmConnect
     Public TEMPLATEPATH As String = IO.Path.Combine(My.Application.Info.DirectoryPath, "CMMap.vss")
     Public FILENAME As String = "CMMap.vsd"
     Public strHelpPath As String = IO.Path.Combine(My.Application.Info.DirectoryPath, "CMMap.htm")
-    Public SiteCode3 As String
+    Public TopSiteCode As String
     Public FirstSite As String
 
     Friend WithEvents BackgroundWorker1 As System.ComponentModel.BackgroundWorker
@@ -36,11 +36,11 @@ Partial Public Class frmConnect
 
     ''' <summary>
     ''' The six layout handlers run on Enter, meaning when the button gets focus, not on a checked
-    ''' change. Each one sets all six buttons itself so exactly one stays checked, and sets index1
-    ''' to match: RadialCenter 0, RadialCurved 1, FlowChartOrg 2, FlowChartAngle 3, CircularSimple
-    ''' 4, CircularAngle 5.
+    ''' change. Each one sets all six buttons itself so exactly one stays checked, and sets
+    ''' layoutIndex to match: RadialCenter 0, RadialCurved 1, FlowChartOrg 2, FlowChartAngle 3,
+    ''' CircularSimple 4, CircularAngle 5.
     ''' </summary>
-    Private Sub RadioButton1_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadialCenter.Enter
+    Private Sub RadialCenter_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadialCenter.Enter
         RadialCenter.Checked = True
         RadialCurved.Checked = False
         FlowChartOrg.Checked = False
@@ -48,59 +48,59 @@ Partial Public Class frmConnect
         CircularSimple.Checked = False
         CircularAngle.Checked = False
 
-        index1 = 0
+        layoutIndex = 0
 
     End Sub
-    Private Sub RadioButton2_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadialCurved.Enter
+    Private Sub RadialCurved_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadialCurved.Enter
         RadialCenter.Checked = False
         RadialCurved.Checked = True
         FlowChartOrg.Checked = False
         FlowChartAngle.Checked = False
         CircularSimple.Checked = False
         CircularAngle.Checked = False
-        index1 = 1
+        layoutIndex = 1
 
     End Sub
 
-    Private Sub RadioButton3_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlowChartOrg.Enter
+    Private Sub FlowChartOrg_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlowChartOrg.Enter
         RadialCenter.Checked = False
         RadialCurved.Checked = False
         FlowChartOrg.Checked = True
         FlowChartAngle.Checked = False
         CircularSimple.Checked = False
         CircularAngle.Checked = False
-        index1 = 2
+        layoutIndex = 2
 
     End Sub
 
-    Private Sub RadioButton4_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlowChartAngle.Enter
+    Private Sub FlowChartAngle_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FlowChartAngle.Enter
         RadialCenter.Checked = False
         RadialCurved.Checked = False
         FlowChartOrg.Checked = False
         FlowChartAngle.Checked = True
         CircularSimple.Checked = False
         CircularAngle.Checked = False
-        index1 = 3
+        layoutIndex = 3
     End Sub
 
-    Private Sub RadioButton5_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CircularSimple.Enter
+    Private Sub CircularSimple_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CircularSimple.Enter
         RadialCenter.Checked = False
         RadialCurved.Checked = False
         FlowChartOrg.Checked = False
         FlowChartAngle.Checked = False
         CircularSimple.Checked = True
         CircularAngle.Checked = False
-        index1 = 4
+        layoutIndex = 4
     End Sub
 
-    Private Sub RadioButton6_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CircularAngle.Enter
+    Private Sub CircularAngle_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CircularAngle.Enter
         RadialCenter.Checked = False
         RadialCurved.Checked = False
         FlowChartOrg.Checked = False
         FlowChartAngle.Checked = False
         CircularSimple.Checked = False
         CircularAngle.Checked = True
-        index1 = 5
+        layoutIndex = 5
     End Sub
     Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
         Try
@@ -125,7 +125,7 @@ Partial Public Class frmConnect
             My.Settings.User = txtUser.Text
             My.Settings.Location = TxtLocation.Text
             My.Settings.Name = TxtName.Text
-            ' Radio1 to Radio6 follow the same order as index1 0 to 5.
+            ' Radio1 to Radio6 follow the same order as layoutIndex 0 to 5.
             My.Settings.Radio1 = Me.RadialCenter.Checked
             My.Settings.Radio2 = Me.RadialCurved.Checked
             My.Settings.Radio3 = Me.FlowChartOrg.Checked

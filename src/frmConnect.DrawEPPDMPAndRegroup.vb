@@ -12,7 +12,7 @@ Partial Public Class frmConnect
     Public vDoc As Visio.Document
     Public vPage As Visio.Page
     Public visCell As Visio.Cell
-    Public index1 As Int16
+    Public layoutIndex As Int16
     Public dWidth As Double
     Public dHeight As Double
 
@@ -263,20 +263,20 @@ Partial Public Class frmConnect
 
 
     ''' <summary>
-    ''' Applies the layout settings for row index1 of layoutArray, lays out the page, fits it to the
-    ''' drawing with margin, then adds the background.
+    ''' Applies the layout settings for row layoutIndex of layoutArray, lays out the page, fits it to
+    ''' the drawing with margin, then adds the background.
     ''' </summary>
     Private Sub Regroup()
         Try
             vPage = vDoc.Pages.Item(1)
             ' Columns 0 to 3 of layoutArray feed four page settings, in this order.
-            SetPageLayoutAndRouting(vPage, 8, layoutArray(index1, 0))
-            SetPageLayoutAndRouting(vPage, 10, layoutArray(index1, 1))
-            SetPageLayoutAndRouting(vPage, 9, layoutArray(index1, 2))
-            If index1 = layoutArray.GetLength(0) - 1 Then
-                SetPageLayoutAndRouting(vPage, 1, layoutArray(index1, 3))
+            SetPageLayoutAndRouting(vPage, 8, layoutArray(layoutIndex, 0))
+            SetPageLayoutAndRouting(vPage, 10, layoutArray(layoutIndex, 1))
+            SetPageLayoutAndRouting(vPage, 9, layoutArray(layoutIndex, 2))
+            If layoutIndex = layoutArray.GetLength(0) - 1 Then
+                SetPageLayoutAndRouting(vPage, 1, layoutArray(layoutIndex, 3))
             Else
-                SetPageLayoutAndRouting(vPage, 29, layoutArray(index1, 3))
+                SetPageLayoutAndRouting(vPage, 29, layoutArray(layoutIndex, 3))
             End If
 
 

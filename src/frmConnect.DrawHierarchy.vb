@@ -244,18 +244,18 @@ Partial Public Class frmConnect
 
             If StopDrawing = False Then
                 ' This filter on ReportingSiteCode selects the top site.
-                Dim wql As [String] = "SELECT * FROM SMS_Site where ReportingSiteCode=''"
-                Dim Master As IResultObject = connection.QueryProcessor.ExecuteQuery(wql)
+                Dim wql As String = "SELECT * FROM SMS_Site where ReportingSiteCode=''"
+                Dim TopSites As IResultObject = connection.QueryProcessor.ExecuteQuery(wql)
 
                 ' If the query returns more than one row, this loop keeps the last SiteCode in
-                ' SiteCode3 and FirstSite, while the loop below keeps only the first row. The two
-                ' can differ, and LevelSite is started from SiteCode3, not from siteCode.
-                For Each Site3 As IResultObject In Master
-                    SiteCode3 = Site3("SiteCode").StringValue.ToString
-                    FirstSite = SiteCode3
+                ' TopSiteCode and FirstSite, while the loop below keeps only the first row. The two
+                ' can differ, and LevelSite is started from TopSiteCode, not from siteCode.
+                For Each TopSite As IResultObject In TopSites
+                    TopSiteCode = TopSite("SiteCode").StringValue.ToString
+                    FirstSite = TopSiteCode
                 Next
 
-                Debug.WriteLine("Site: " & SiteCode3)
+                Debug.WriteLine("Site: " & TopSiteCode)
 
                 Dim siteCode As String
                 Dim componentServer As String
@@ -558,9 +558,9 @@ Partial Public Class frmConnect
                     ListBox1.Items.Add("Drawing Sub Site : " & My.Computer.Clock.LocalTime)
                 End If
 
-                ' Child sites start at level 1 under SiteCode3, after all role shapes of the top
+                ' Child sites start at level 1 under TopSiteCode, after all role shapes of the top
                 ' site are on the page.
-                LevelSite(SiteCode3, 1)
+                LevelSite(TopSiteCode, 1)
                 Application.DoEvents()
             End If
             If CheckDebug.Checked = True Then

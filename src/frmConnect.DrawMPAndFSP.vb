@@ -36,7 +36,7 @@ Partial Public Class frmConnect
                     ListBox1.Items.Add("Adding MP Visio Layer : " & My.Computer.Clock.LocalTime)
                 End If
 
-                Dim DefaultManagementPoint As String = Nothing
+                Dim ManagementPointQuery As String = Nothing
                 Dim SystemResourceResourceType As String = Nothing
                 Dim SystemResourceSiteCode As String = Nothing
                 Dim SystemResourceServerName As String = Nothing
@@ -50,9 +50,9 @@ Partial Public Class frmConnect
                 ' Backslashes are escaped before quotes so that the backslash added for a quote is
                 ' not doubled. For example, a site code of A'B becomes A\'B inside the WQL
                 ' literal.
-                DefaultManagementPoint = "SELECT * FROM sms_systemresourcelist WHERE SiteCode='" & Replace(Replace(SiteCode, "\", "\\"), "'", "\'") & "' AND RoleName='SMS Management Point'"
+                ManagementPointQuery = "SELECT * FROM sms_systemresourcelist WHERE SiteCode='" & Replace(Replace(SiteCode, "\", "\\"), "'", "\'") & "' AND RoleName='SMS Management Point'"
 
-                searcher = connection.QueryProcessor.ExecuteQuery(DefaultManagementPoint)
+                searcher = connection.QueryProcessor.ExecuteQuery(ManagementPointQuery)
 
                 For Each managementPointresults In searcher
                     SystemResourceResourceType = managementPointresults("ResourceType").StringValue.ToString
@@ -162,26 +162,26 @@ Partial Public Class frmConnect
                         ListBox1.Items.Add("Adding FSP Visio Layer : " & My.Computer.Clock.LocalTime)
                     End If
 
-                    Dim DefaultManagementPoint As String = Nothing
+                    Dim FallbackStatusPointQuery As String = Nothing
                     Dim SystemResourceResourceType As String = Nothing
                     Dim SystemResourceSiteCode As String = Nothing
                     Dim SystemResourceServerName As String = Nothing
 
                     Dim searcher As IResultObject
-                    Dim managementPointresults As IResultObject
+                    Dim fallbackStatusPointresults As IResultObject
 
                     Trace.WriteLine("Searching for Fallback Status Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                     ListBox1.Items.Add("Searching for Fallback Status Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
 
                     ' Same escaping as the management point query: backslashes first, then quotes.
-                    DefaultManagementPoint = "SELECT * FROM sms_systemresourcelist WHERE SiteCode='" & Replace(Replace(SiteCode, "\", "\\"), "'", "\'") & "' AND RoleName='SMS Fallback Status Point'"
+                    FallbackStatusPointQuery = "SELECT * FROM sms_systemresourcelist WHERE SiteCode='" & Replace(Replace(SiteCode, "\", "\\"), "'", "\'") & "' AND RoleName='SMS Fallback Status Point'"
 
-                    searcher = connection.QueryProcessor.ExecuteQuery(DefaultManagementPoint)
+                    searcher = connection.QueryProcessor.ExecuteQuery(FallbackStatusPointQuery)
 
-                    For Each managementPointresults In searcher
-                        SystemResourceResourceType = managementPointresults("ResourceType").StringValue.ToString
-                        SystemResourceSiteCode = managementPointresults("SiteCode").StringValue.ToString
-                        SystemResourceServerName = managementPointresults("ServerName").StringValue.ToString
+                    For Each fallbackStatusPointresults In searcher
+                        SystemResourceResourceType = fallbackStatusPointresults("ResourceType").StringValue.ToString
+                        SystemResourceSiteCode = fallbackStatusPointresults("SiteCode").StringValue.ToString
+                        SystemResourceServerName = fallbackStatusPointresults("ServerName").StringValue.ToString
 
                         ' An empty name also matches Nothing here, so such rows draw nothing.
                         If SystemResourceServerName = Nothing Then

@@ -184,7 +184,7 @@ Partial Public Class frmConnect
                     End If
                     ' Find the AIS Server
                     Dim aisQuery As String = Nothing
-                    Dim AIiresourceType As String = Nothing
+                    Dim AIresourceType As String = Nothing
                     Dim AIsiteCode As String = Nothing
                     Dim AIservername As String = Nothing
 
@@ -210,7 +210,7 @@ Partial Public Class frmConnect
                     ResultObject = connection.QueryProcessor.ExecuteQuery(aisQuery)
 
                     For Each aisResult As IResultObject In ResultObject
-                        AIiresourceType = aisResult("ResourceType").StringValue.ToString
+                        AIresourceType = aisResult("ResourceType").StringValue.ToString
                         AIsiteCode = aisResult("SiteCode").StringValue.ToString
                         AIservername = aisResult("ServerName").StringValue.ToString
 

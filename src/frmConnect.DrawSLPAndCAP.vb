@@ -38,10 +38,9 @@ Partial Public Class frmConnect
                         ListBox1.Items.Add("Adding SLP Visio Layer : " & My.Computer.Clock.LocalTime)
                     End If
 
-                    ' Define WMI object for enumeration
-                    Dim vWMIObject As String = Nothing 'Used to house SQL statements
-                    Dim svResourceType, svSQLServer, svSiteCode As String
-                    svResourceType = Nothing : svSQLServer = Nothing : svSiteCode = Nothing
+                    Dim svQuery As String = Nothing 'Used to house the WQL query
+                    Dim svResourceType, svServerName, svSiteCode As String
+                    svResourceType = Nothing : svServerName = Nothing : svSiteCode = Nothing
 
                     'SLP
                     Trace.WriteLine("Searching for Server Locator Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
@@ -49,19 +48,19 @@ Partial Public Class frmConnect
                     ' Backslashes are doubled before quotes are escaped. For example, O'X becomes
                     ' O\'X. In the other order the added backslash would be doubled to O\\'X,
                     ' which closes the string early.
-                    vWMIObject = "SELECT * FROM sms_systemresourcelist WHERE SiteCode='" & Replace(Replace(SiteCode, "\", "\\"), "'", "\'") & "' AND RoleName='SMS Server Locator Point'"
+                    svQuery = "SELECT * FROM sms_systemresourcelist WHERE SiteCode='" & Replace(Replace(SiteCode, "\", "\\"), "'", "\'") & "' AND RoleName='SMS Server Locator Point'"
                     ' connection must already be connected to the site provider. A failure here
                     ' lands in the Catch below.
-                    Dim v2results As IResultObject = connection.QueryProcessor.ExecuteQuery(vWMIObject)
+                    Dim v2results As IResultObject = connection.QueryProcessor.ExecuteQuery(svQuery)
                     ' With zero rows nothing is drawn and no "No SLP found" line is logged.
                     ' Duplicate rows give duplicate shapes.
                     For Each res As IResultObject In v2results
                         svResourceType = res("ResourceType").StringValue.ToString
                         svSiteCode = res("SiteCode").StringValue.ToString
-                        svSQLServer = res("ServerName").StringValue.ToString
+                        svServerName = res("ServerName").StringValue.ToString
                         ' In Visual Basic a string compared with Nothing is also equal when empty,
                         ' so an empty ServerName counts as not found.
-                        If svSQLServer = Nothing Then
+                        If svServerName = Nothing Then
                             Trace.WriteLine("No SLP found : " & My.Computer.Clock.LocalTime)
                             ListBox1.Items.Add("No SLP found : " & My.Computer.Clock.LocalTime)
                         Else
@@ -81,7 +80,7 @@ Partial Public Class frmConnect
                             End If
 
                             ' Shape
-                            vServerShape.Text = "SLP" & System.Environment.NewLine & svSQLServer.ToUpper
+                            vServerShape.Text = "SLP" & System.Environment.NewLine & svServerName.ToUpper
 
                             ' Master
                             vConnectorMaster = vStencil.Masters.Item("Dynamic Connector")
@@ -168,24 +167,23 @@ Partial Public Class frmConnect
 
                     End If
 
-                    ' Define WMI object for enumeration
-                    Dim vWMIObject As String = Nothing 'Used to house SQL statements
-                    Dim svResourceType, svSQLServer, svSiteCode As String
-                    svResourceType = Nothing : svSQLServer = Nothing : svSiteCode = Nothing
+                    Dim svQuery As String = Nothing 'Used to house the WQL query
+                    Dim svResourceType, svServerName, svSiteCode As String
+                    svResourceType = Nothing : svServerName = Nothing : svSiteCode = Nothing
 
                     'CAP
                     Trace.WriteLine("Searching for Client Access Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                     ListBox1.Items.Add("Searching for Client Access Point : " & SiteServer.ToUpper & ": " & My.Computer.Clock.LocalTime)
                     ' Backslashes are doubled before quotes are escaped, so the backslash added
                     ' for a quote is not doubled again.
-                    vWMIObject = "SELECT * FROM sms_systemresourcelist WHERE SiteCode='" & Replace(Replace(SiteCode, "\", "\\"), "'", "\'") & "' AND RoleName='SMS Client Access Point'"
-                    Dim v2results As IResultObject = connection.QueryProcessor.ExecuteQuery(vWMIObject)
+                    svQuery = "SELECT * FROM sms_systemresourcelist WHERE SiteCode='" & Replace(Replace(SiteCode, "\", "\\"), "'", "\'") & "' AND RoleName='SMS Client Access Point'"
+                    Dim v2results As IResultObject = connection.QueryProcessor.ExecuteQuery(svQuery)
                     For Each res As IResultObject In v2results
                         svResourceType = res("ResourceType").StringValue.ToString
                         svSiteCode = res("SiteCode").StringValue.ToString
-                        svSQLServer = res("ServerName").StringValue.ToString
+                        svServerName = res("ServerName").StringValue.ToString
                         ' An empty ServerName also equals Nothing here.
-                        If svSQLServer = Nothing Then
+                        If svServerName = Nothing Then
                             Trace.WriteLine("No CAP found : " & My.Computer.Clock.LocalTime)
                             ListBox1.Items.Add("No CAP found : " & My.Computer.Clock.LocalTime)
                         Else
@@ -203,7 +201,7 @@ Partial Public Class frmConnect
                             End If
 
                             ' Shape
-                            vServerShape.Text = "CAP" & System.Environment.NewLine & svSQLServer.ToUpper
+                            vServerShape.Text = "CAP" & System.Environment.NewLine & svServerName.ToUpper
 
                             ' Master
                             vConnectorMaster = vStencil.Masters.Item("Dynamic Connector")

@@ -110,13 +110,13 @@ Partial Public Class frmConnect
             FlowChartAngle.Checked = My.Settings.Radio4
             CircularSimple.Checked = My.Settings.Radio5
             CircularAngle.Checked = My.Settings.Radio6
-            ' index1 follows the restored button, as the Enter handlers set it: Radio1 to Radio6
-            ' are index1 0 to 5.
-            If RadialCurved.Checked = True Then index1 = 1
-            If FlowChartOrg.Checked = True Then index1 = 2
-            If FlowChartAngle.Checked = True Then index1 = 3
-            If CircularSimple.Checked = True Then index1 = 4
-            If CircularAngle.Checked = True Then index1 = 5
+            ' layoutIndex follows the restored button, as the Enter handlers set it: Radio1 to
+            ' Radio6 are layoutIndex 0 to 5.
+            If RadialCurved.Checked = True Then layoutIndex = 1
+            If FlowChartOrg.Checked = True Then layoutIndex = 2
+            If FlowChartAngle.Checked = True Then layoutIndex = 3
+            If CircularSimple.Checked = True Then layoutIndex = 4
+            If CircularAngle.Checked = True Then layoutIndex = 5
             CheckACWSP.Checked = My.Settings.ACWSP
             CheckACWP.Checked = My.Settings.ACWP
             CheckAIS.Checked = My.Settings.AIS
@@ -209,29 +209,29 @@ Partial Public Class frmConnect
     ''' </summary>
     Private Sub LevelSite(ByVal Parent As String, ByVal Depth As Int16)
         Try
-            Dim CFG As String
+            Dim wql As String
             Dim SiteCode As String = vbNullString
             Dim ServerName As String = vbNullString
             Dim ReportingSiteCode As String = vbNullString
             Dim SiteName As String = vbNullString
-            Dim Type2 As Int32 = 0
+            Dim SiteType As Int32 = 0
             Dim SiteVersion As String = vbNullString
-            Dim SiteVersion2 As String = vbNullString
+            Dim SiteVersionName As String = vbNullString
 
             ' Backslashes are doubled before quotes are escaped, so the backslash added in front
             ' of a quote is not doubled again. For example, a parent of O'X becomes O\'X inside
             ' the WQL string literal.
-            CFG = "SELECT * FROM SMS_Site where ReportingSiteCode='" & Replace(Replace(Parent, "\", "\\"), "'", "\'") & "'"
-            Dim Query As IResultObject = connection.QueryProcessor.ExecuteQuery(CFG)
-            For Each ComputerSystem As IResultObject In Query
-                SiteCode = ComputerSystem("SiteCode").StringValue.ToString
+            wql = "SELECT * FROM SMS_Site where ReportingSiteCode='" & Replace(Replace(Parent, "\", "\\"), "'", "\'") & "'"
+            Dim ChildSites As IResultObject = connection.QueryProcessor.ExecuteQuery(wql)
+            For Each ChildSite As IResultObject In ChildSites
+                SiteCode = ChildSite("SiteCode").StringValue.ToString
                 ' This relies on implicit string-to-integer conversion. A non-numeric Type raises
                 ' an exception that lands in the Catch and ends the loop for this parent.
-                Type2 = ComputerSystem("Type").StringValue.ToString
-                ServerName = ComputerSystem("ServerName").StringValue.ToString
-                ReportingSiteCode = ComputerSystem("ReportingSiteCode").StringValue.ToString
-                SiteName = ComputerSystem("SiteName").StringValue.ToString
-                SiteVersion = ComputerSystem("Version").StringValue.ToString
+                SiteType = ChildSite("Type").StringValue.ToString
+                ServerName = ChildSite("ServerName").StringValue.ToString
+                ReportingSiteCode = ChildSite("ReportingSiteCode").StringValue.ToString
+                SiteName = ChildSite("SiteName").StringValue.ToString
+                SiteVersion = ChildSite("Version").StringValue.ToString
                 If CheckClient.Checked = True Then
                     ' This is queried only when client counts are ticked; otherwise UserCount
                     ' keeps whatever it held before.
@@ -240,11 +240,11 @@ Partial Public Class frmConnect
                 ' Only the first character of the version is checked. Anything not starting with 4
                 ' or 5, including an empty string, is labelled SMS 2003.
                 If SiteVersion.StartsWith("5") = True Then
-                    SiteVersion2 = "SCCM 2012"
+                    SiteVersionName = "SCCM 2012"
                 ElseIf SiteVersion.StartsWith("4") = True Then
-                    SiteVersion2 = "SCCM 2007"
+                    SiteVersionName = "SCCM 2007"
                 Else
-                    SiteVersion2 = "SMS 2003"
+                    SiteVersionName = "SMS 2003"
                 End If
                 ' The site equal to FirstSite is not drawn here, but its children are still walked
                 ' below.
@@ -252,7 +252,7 @@ Partial Public Class frmConnect
                 Else
                     ' Indentation grows by three spaces per level, so depth 2 gives six spaces.
                     Debug.WriteLine(Space(Depth * 3) & "Site: " & SiteCode)
-                    DrawSite(SiteCode, Type2, ServerName, ReportingSiteCode, SiteName, SiteVersion2)
+                    DrawSite(SiteCode, SiteType, ServerName, ReportingSiteCode, SiteName, SiteVersionName)
                 End If
                 ' Depth-first recursion: all sites reporting to this one are walked before the
                 ' next sibling. Each call adds one level of Depth.
