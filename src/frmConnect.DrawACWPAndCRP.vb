@@ -16,10 +16,6 @@ Imports System.Security.Cryptography
 Partial Public Class frmConnect
     Inherits System.Windows.Forms.Form
 
-#Region "Visio Interop"
-
-#End Region
-
     Friend WithEvents CheckCRP As System.Windows.Forms.CheckBox
     Friend WithEvents CheckACWP As System.Windows.Forms.CheckBox
 

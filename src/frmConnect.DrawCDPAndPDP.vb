@@ -11,8 +11,6 @@ Partial Public Class frmConnect
 
 #Region "Declarations"
 
-    'Connection Information
-
     Friend WithEvents CheckPDP As System.Windows.Forms.CheckBox
     Friend WithEvents CheckCDP As System.Windows.Forms.CheckBox
 #End Region

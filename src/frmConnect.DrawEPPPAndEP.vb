@@ -9,12 +9,6 @@ Partial Public Class frmConnect
     Friend WithEvents CheckEP As System.Windows.Forms.CheckBox
     Friend WithEvents CheckEPPP As System.Windows.Forms.CheckBox
 
-#Region " Declarations "
-
-#End Region
-
-#Region " Menu "
-
 #Region " Draw Endpoint Protection Point "
 
     ''' <summary>
@@ -162,7 +156,7 @@ Partial Public Class frmConnect
 
 #End Region
 
-#Region " Draw Enrollment proxy Point "
+#Region " Draw Enrollment Point "
 
     ''' <summary>
     ''' Follows the same steps as DrawEPPP for the enrollment server role, using the EP layer and
@@ -281,8 +275,6 @@ Partial Public Class frmConnect
                    "Error Time    = " & My.Computer.Clock.LocalTime, MsgBoxStyle.Exclamation, Version)
         End Try
     End Sub
-
-#End Region
 
 #End Region
 

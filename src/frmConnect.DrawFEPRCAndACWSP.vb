@@ -16,8 +16,6 @@ Partial Public Class frmConnect
     Friend WithEvents CheckFEPRC As System.Windows.Forms.CheckBox
     Friend WithEvents CheckACWSP As System.Windows.Forms.CheckBox
 
-#Region "SCCM 2007 Section"
-
     ''' <summary>
     ''' Draws the malware-protection report component for one site and connects it to that site's
     ''' shape. The work only happens when CheckFEPRC is ticked and the version is neither "SMS 2003"
@@ -285,7 +283,5 @@ Partial Public Class frmConnect
             MsgBox("Error Source  = " & ex.Message & vbCrLf & vbCrLf & "Error Message = " & If(ex.InnerException IsNot Nothing, ex.InnerException.ToString, "") & vbCrLf & vbCrLf & "Error Time    = " & My.Computer.Clock.LocalTime, MsgBoxStyle.Exclamation, Version)
         End Try
     End Sub
-
-#End Region
 
 End Class

@@ -12,9 +12,6 @@ Partial Public Class frmConnect
     Friend WithEvents CheckFSP As System.Windows.Forms.CheckBox
     Friend WithEvents CheckMP As System.Windows.Forms.CheckBox
 
-#Region "Public Declarations and variables"
-#End Region
-
     ''' <summary>
     ''' Draws one shape per management point that the site SiteCode reports, each glued to the
     ''' site's shape vFromShape(SiteCount). vApp, vStencil, vExistingLayers and connection must

@@ -6,20 +6,10 @@ Imports Microsoft.ConfigurationManagement.ManagementProvider.WqlQueryEngine
 Partial Public Class frmConnect
     Inherits System.Windows.Forms.Form
 
-
-#Region "Declarations"
-
-#End Region ' Declarations
-
-
-#Region "Windows Form Designer generated code"
-
     Friend WithEvents CheckMDP As System.Windows.Forms.CheckBox
     Friend WithEvents CheckXDP As System.Windows.Forms.CheckBox
 
-#End Region ' Windows Form Designer generated code
-
-#Region "Draw MDP"
+#Region "Draw XDP and MDP"
     ''' <summary>
     ''' Drops one PXE distribution point shape per row returned for SiteCode and glues a connector
     ''' from each to the site's shape. The caller must have set vApp, vStencil, vExistingLayers,

@@ -6,10 +6,6 @@ Imports Microsoft.ConfigurationManagement.ManagementProvider.WqlQueryEngine
 Partial Public Class frmConnect
     Inherits System.Windows.Forms.Form
 
-#Region "Variables"
-
-#End Region
-
 #Region "User Count"
 
     ''' <summary>
