@@ -2,7 +2,6 @@ Imports Microsoft.Office.Interop
 Imports System.Management
 Imports Microsoft.ConfigurationManagement.ManagementProvider
 Imports Microsoft.ConfigurationManagement.ManagementProvider.WqlQueryEngine
-Imports AdminUI.WqlQueryEngine
 Imports System.Security.Principal
 Imports Microsoft.Win32
 
