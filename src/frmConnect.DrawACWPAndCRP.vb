@@ -5,7 +5,6 @@ Imports System.Diagnostics
 Imports System.Windows.Forms
 
 Imports System.Resources
-Imports System.Management
 
 Imports Microsoft.Office.Interop
 Imports Microsoft.ConfigurationManagement.ManagementProvider

@@ -1,5 +1,4 @@
 #Region "Imports"
-Imports System.Management
 Imports Microsoft.Win32
 Imports Microsoft.ConfigurationManagement.ManagementProvider
 Imports Microsoft.ConfigurationManagement.ManagementProvider.WqlQueryEngine

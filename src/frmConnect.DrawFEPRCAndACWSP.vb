@@ -2,7 +2,6 @@
 Imports Microsoft.Office.Interop.Visio
 Imports System
 Imports System.ComponentModel
-Imports System.Management
 Imports Microsoft.Win32
 Imports System.Security.AccessControl
 Imports System.Security.Principal

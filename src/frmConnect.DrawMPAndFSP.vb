@@ -1,7 +1,6 @@
 Imports Visio = Microsoft.Office.Interop.Visio
 Imports Microsoft.ConfigurationManagement.ManagementProvider
 Imports Microsoft.ConfigurationManagement.ManagementProvider.WqlQueryEngine
-Imports System.Management
 Imports System.Windows.Forms
 Imports System.Security
 Imports System.Diagnostics

@@ -1,7 +1,6 @@
 Imports Microsoft.Office.Interop
 Imports Microsoft.ConfigurationManagement.ManagementProvider
 Imports Microsoft.ConfigurationManagement.ManagementProvider.WqlQueryEngine
-Imports System.Management
 
 Partial Public Class frmConnect
     Inherits System.Windows.Forms.Form

@@ -6,7 +6,6 @@ Imports Microsoft.Office.Interop.Visio
 Imports Microsoft.ConfigurationManagement.ManagementProvider
 Imports Microsoft.ConfigurationManagement.ManagementProvider.WqlQueryEngine
 
-Imports System.Management
 
 Partial Public Class frmConnect
     Inherits System.Windows.Forms.Form

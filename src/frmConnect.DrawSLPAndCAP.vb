@@ -1,5 +1,4 @@
 Imports Microsoft.Office.Interop
-Imports System.Management
 Imports Microsoft.ConfigurationManagement.ManagementProvider
 Imports Microsoft.ConfigurationManagement.ManagementProvider.WqlQueryEngine
 

@@ -1,6 +1,5 @@
 Imports Microsoft.ConfigurationManagement.ManagementProvider
 Imports Microsoft.Office.Interop.Visio
-Imports System.Management
 Imports Microsoft.ConfigurationManagement.ManagementProvider.WqlQueryEngine
 
 Partial Public Class frmConnect

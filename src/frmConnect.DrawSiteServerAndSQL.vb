@@ -8,7 +8,6 @@ Imports Microsoft.ConfigurationManagement.DesiredConfigurationManagement
 Imports Microsoft.ConfigurationManagement.ManagementProvider
 Imports Microsoft.ConfigurationManagement.ManagementProvider.WqlQueryEngine
 Imports Microsoft.ConfigurationManagement.ManagementProvider.Updates
-Imports System.Management
 Imports System.Security
 Imports System.Net.Sockets
 Imports System.Windows.Forms.ListBox

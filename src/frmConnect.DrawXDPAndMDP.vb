@@ -1,4 +1,3 @@
-Imports System.Management
 Imports Microsoft.Office.Interop
 Imports Microsoft.ConfigurationManagement.ManagementProvider
 Imports Microsoft.ConfigurationManagement.ManagementProvider.WqlQueryEngine
